@@ -59,6 +59,20 @@ Public Class frmAlbum
     End Sub
 
     Private Sub SaveForm()
+        Dim index As Integer = GetSortGroupIndex(txtName, txtSortName, txtSortNameOverride)
+
+        ' Write out data and set row state
+
+        source.Item("Title") = txtName.Text
+        source.Item("SortTitle") = txtSortName.Text
+        source.Item("SortTitleOverride") = txtSortNameOverride.Text
+        source.Item("SortTitleGroupIndex") = index
+
+        ESE.UpdateRow(source.Row)
+    End Sub
+
+    ''' <summary>The sort group index of a name, its sort name and override; frmArtist uses it too.</summary>
+    Friend Shared Function GetSortGroupIndex(txtName As TextBox, txtSortName As TextBox, txtSortNameOverride As TextBox) As Integer
         Dim chk As Char
         Dim index As Integer
 
@@ -93,15 +107,8 @@ Public Class frmAlbum
             index = 0
         End If
 
-        ' Write out data and set row state
-
-        source.Item("Title") = txtName.Text
-        source.Item("SortTitle") = txtSortName.Text
-        source.Item("SortTitleOverride") = txtSortNameOverride.Text
-        source.Item("SortTitleGroupIndex") = index
-
-        ESE.UpdateRow(source.Row)
-    End Sub
+        Return index
+    End Function
 
     Private Sub ChooseCover()
         If dlgCoverImage.ShowDialog() = DialogResult.OK Then
