@@ -25,7 +25,12 @@ Public Class frmMain
     End Sub
 
     Private Sub GrooveDatabaseInfoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GrooveDatabaseInfoToolStripMenuItem.Click
-        MsgBox(GetDatabasePath())
+        ' Without a database the error is shown instead; left unhandled it would end the program.
+        Try
+            MsgBox(GetDatabasePath())
+        Catch exc As DirectoryNotFoundException
+            MsgBox(exc.Message)
+        End Try
     End Sub
 
     Private Sub ArtistsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ArtistsToolStripMenuItem.Click

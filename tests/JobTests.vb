@@ -85,6 +85,7 @@ Public Class JobTests
 
         Assert.StartsWith("Groove database folder has not been created.", message)
         Assert.EndsWith("Path: " & folderPath, message)
+        Assert.Equal(message, AnswerMessageBox(AddressOf main.GrooveDatabaseInfoToolStripMenuItem.PerformClick))
         MakeDatabase()
         main.ReloadDatabaseToolStripMenuItem.PerformClick()
         Assert.Equal(2, main.lstArtists.Items.Count)
