@@ -50,22 +50,30 @@ Public Class JobTests
         Return ESE.GetTable(dbPath, tableName).Select("ID=" & id).Single()
     End Function
 
-    ' Runs an action that shows a message box, closes the box from a timer and gives its text.
-    Private Function AnswerMessageBox(action As Action) As String
-        Dim text As String = Nothing
+    ' Runs an action that shows a modal form and, from a timer, hands that form to answer.
+    Private Sub Answer(action As Action, answer As Action(Of Form))
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick,
                 Sub()
-                    Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
-                    If box IsNot Nothing Then
+                    Dim shown = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
+                    If shown IsNot Nothing Then
                         timer.Stop()
-                        text = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
-                        box.Close()
+                        answer(shown)
                     End If
                 End Sub
             timer.Start()
             action()
         End Using
+    End Sub
+
+    ' Runs an action that shows a message box, closes the box and gives its text.
+    Private Function AnswerMessageBox(action As Action) As String
+        Dim text As String = Nothing
+        Answer(action,
+            Sub(box)
+                text = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
+                box.Close()
+            End Sub)
         Return text
     End Function
 
@@ -161,12 +169,7 @@ Public Class JobTests
         Using stream = File.Create(jpg), picture As New Bitmap(8, 8)
             picture.Save(stream, Imaging.ImageFormat.Jpeg)
         End Using
-        MakeDatabase(jpg)
-        Dim album As New frmAlbum(ESE.GetTable(dbPath, "tblAudioAlbum").DefaultView(0))
-        album.Show()
-        Assert.Equal(8, album.imgCover.Image.Width)
-
-        ' Three empty MPEG-1 layer III frames, then the same with the picture embedded.
+        ' Three empty MPEG-1 layer III frames, without a picture and then with the one above.
         Dim mp3 = Path.Combine(folderPath, "song.mp3")
         File.WriteAllBytes(mp3, Enumerable.Range(0, 3 * 417).Select(Function(i) CByte({&HFF, &HFB, &H90, 0, 0}(Math.Min(i Mod 417, 4)))).ToArray())
         Assert.Null(Shell.GetFileThumbnail(mp3))
@@ -174,7 +177,19 @@ Public Class JobTests
             media.Tag.Pictures = {New TagLib.Picture(New TagLib.ByteVector(File.ReadAllBytes(jpg)))}
             media.Save()
         End Using
-        Assert.Equal(8, Shell.GetFileThumbnail(mp3).Width)
+        MakeDatabase(jpg)
+        Dim album As New frmAlbum(ESE.GetTable(dbPath, "tblAudioAlbum").DefaultView(0))
+        album.Show()
+        Assert.Equal(8, album.imgCover.Image.Width)
+        album.imgCover.Image = Nothing
+
+        ' A click on the cover opens the file dialog, which takes the file name given.
+        album.dlgCoverImage.FileName = mp3
+        Answer(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(album.imgCover, {EventArgs.Empty}),
+               Sub(dialog) dialog.AcceptButton.PerformClick())
+        Assert.Equal(8, album.imgCover.Image.Width)
+        album.cmdSave.PerformClick()
+        Assert.Equal(mp3.Replace("\", "/"), Record("tblAudioAlbum", 10)("ImageURL"))
     End Sub
 
     <Fact>
