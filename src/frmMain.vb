@@ -25,10 +25,11 @@ Public Class frmMain
     End Sub
 
     Private Sub GrooveDatabaseInfoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GrooveDatabaseInfoToolStripMenuItem.Click
-        ' Without a database the error is shown instead; left unhandled it would end the program.
+        ' Without a database or its setting the error is shown instead; left unhandled it would end
+        ' the program.
         Try
             MsgBox(GetDatabasePath())
-        Catch exc As DirectoryNotFoundException
+        Catch exc As Exception
             MsgBox(exc.Message)
         End Try
     End Sub
@@ -100,6 +101,7 @@ Public Class frmMain
                 .Graphics.DrawString(text, fontToUse, brush, boundsF)
                 .DrawFocusRectangle()
             End With
+            fontToUse.Dispose()
         End If
     End Sub
 

@@ -51,7 +51,7 @@ Public Class JobTests
     End Function
 
     ' Runs an action that shows a modal form and, from a timer, hands that form to answer.
-    Private Sub Answer(action As Action, answer As Action(Of Form))
+    Private Shared Sub Answer(action As Action, answer As Action(Of Form))
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick,
                 Sub()
@@ -67,7 +67,7 @@ Public Class JobTests
     End Sub
 
     ' Runs an action that shows a message box, closes the box and gives its text.
-    Private Function AnswerMessageBox(action As Action) As String
+    Private Shared Function AnswerMessageBox(action As Action) As String
         Dim text As String = Nothing
         Answer(action,
             Sub(box)
@@ -97,6 +97,21 @@ Public Class JobTests
         MakeDatabase()
         main.ReloadDatabaseToolStripMenuItem.PerformClick()
         Assert.Equal(2, main.lstArtists.Items.Count)
+
+        ' Without the dbPath setting the error is shown too. Mono reads the settings once, so this
+        ' runs in a domain of its own with an empty configuration.
+        Dim configFile = Path.Combine(folderPath, "empty.config")
+        File.WriteAllText(configFile, "<configuration/>")
+        Dim domain = AppDomain.CreateDomain("no setting", Nothing, New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = configFile})
+        domain.DoCallBack(AddressOf ShowDatabaseInfo)
+        Assert.NotNull(domain.GetData("message"))
+        AppDomain.Unload(domain)
+    End Sub
+
+    Private Shared Sub ShowDatabaseInfo()
+        Using main As New frmMain()
+            AppDomain.CurrentDomain.SetData("message", AnswerMessageBox(AddressOf main.GrooveDatabaseInfoToolStripMenuItem.PerformClick))
+        End Using
     End Sub
 
     <Fact>
