@@ -54,7 +54,7 @@ Public Class frmAlbum
         End If
 
         If Not IsDBNull(source.Item("ImageURL")) Then
-            imgCover.Image = CType(Shell.GetFileThumbnail(source.Item("ImageURL")), Drawing.Image)
+            imgCover.Image = Shell.GetFileThumbnail(source.Item("ImageURL"))
         End If
     End Sub
 
@@ -112,7 +112,7 @@ Public Class frmAlbum
 
     Private Sub ChooseCover()
         If dlgCoverImage.ShowDialog() = DialogResult.OK Then
-            imgCover.Image = CType(Shell.GetFileThumbnail(dlgCoverImage.FileName), Drawing.Image)
+            imgCover.Image = Shell.GetFileThumbnail(dlgCoverImage.FileName)
             ' ImageURL changes only when a thumbnail came back; otherwise the stored path is kept.
             If Not imgCover.Image Is Nothing Then
                 source.Item("ImageURL") = dlgCoverImage.FileName

@@ -150,7 +150,7 @@ Public Class frmMain
             drSelectedArtist = lstArtists.SelectedItem
             ' The filter compares ArtistID with the selected artist's ID written unquoted, so an
             ' ID of 42 gives "ArtistID=42".
-            dview = New DataView(dtAlbums, String.Format("ArtistID={0}", CStr(drSelectedArtist.Item("ID"))), "", DataViewRowState.CurrentRows)
+            dview = New DataView(dtAlbums, String.Format("ArtistID={0}", drSelectedArtist.Item("ID")), "", DataViewRowState.CurrentRows)
         Else
             dview = New DataView(dtAlbums)
         End If
