@@ -73,35 +73,35 @@ Public Class frmAlbum
 
     ''' <summary>The sort group index of a name, its sort name and override; frmArtist uses it too.</summary>
     Friend Shared Function GetSortGroupIndex(txtName As TextBox, txtSortName As TextBox, txtSortNameOverride As TextBox) As Integer
-        Dim chk As Char
+        Dim firstChar As Char
         Dim index As Integer
 
         If Not String.IsNullOrWhiteSpace(txtName.Text) Then
-            chk = txtName.Text.TrimStart()(0)
+            firstChar = txtName.Text.TrimStart()(0)
         End If
 
         ' Later checks win: a non-blank override beats the sort name, which beats the title, but
         ' each counts only when it differs from the title.
         If Not String.IsNullOrWhiteSpace(txtSortName.Text) Then
             If Not txtSortName.Text.Equals(txtName.Text) Then
-                chk = txtSortName.Text.TrimStart()(0)
+                firstChar = txtSortName.Text.TrimStart()(0)
             End If
         End If
 
         If Not String.IsNullOrWhiteSpace(txtSortNameOverride.Text) Then
             If Not txtSortNameOverride.Text.Equals(txtName.Text) Then
-                chk = txtSortNameOverride.Text.TrimStart()(0)
+                firstChar = txtSortNameOverride.Text.TrimStart()(0)
             End If
         End If
 
-        ' Group index: a blank name leaves chk as Chr(0), giving 0; digits give 1; letters give 2
-        ' plus their offset from "A", e.g. "b" is 2 + 66 - 65 = 3 and "Z" is 27; surrogate halves
-        ' give 28.
-        If Char.IsLetter(chk) Then
-            index = 2 + Asc(Char.ToUpper(chk)) - Asc("A")
-        ElseIf Char.IsDigit(chk) Then
+        ' Group index: a blank name leaves firstChar as Chr(0), giving 0; digits give 1; letters
+        ' give 2 plus their offset from "A", e.g. "b" is 2 + 66 - 65 = 3 and "Z" is 27; surrogate
+        ' halves give 28.
+        If Char.IsLetter(firstChar) Then
+            index = 2 + Asc(Char.ToUpper(firstChar)) - Asc("A")
+        ElseIf Char.IsDigit(firstChar) Then
             index = 1
-        ElseIf Char.IsSurrogate(chk) Then
+        ElseIf Char.IsSurrogate(firstChar) Then
             index = 28
         Else
             index = 0

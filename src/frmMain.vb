@@ -94,11 +94,10 @@ Public Class frmMain
             ' the regular style.
             Dim fontToUse As Font = New Font(e.Font, IIf(IsDBNull(drv.Item("ServiceMediaID")), FontStyle.Bold, FontStyle.Regular))
             Dim text As String = drv.Item(lstArtists.DisplayMember)
-            Dim boundsF As Rectangle = e.Bounds
 
             With e
                 .DrawBackground()
-                .Graphics.DrawString(text, fontToUse, brush, boundsF)
+                .Graphics.DrawString(text, fontToUse, brush, .Bounds)
                 .DrawFocusRectangle()
             End With
             fontToUse.Dispose()
