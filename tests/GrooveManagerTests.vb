@@ -1,10 +1,10 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' One test a job of the program, then the rules under them. Each test writes its own database
-''' under the user profile, which the test command points at a temporary folder.
+''' One test for each thing the program does, then the rules under them. Each test writes its own
+''' database under the user profile, which the test command points at a temporary folder.
 ''' </summary>
-Public Class JobTests
+Public Class GrooveManagerTests
     Implements IDisposable
 
     Private ReadOnly folderPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ConfigurationManager.AppSettings("dbPath"))
